@@ -182,6 +182,7 @@ Partial Class frmSettings
         Me.chkSecondaryDisplayPlaySound.AutoSize = True
         Me.chkSecondaryDisplayPlaySound.Checked = True
         Me.chkSecondaryDisplayPlaySound.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkSecondaryDisplayPlaySound.Enabled = False
         Me.chkSecondaryDisplayPlaySound.Location = New System.Drawing.Point(6, 133)
         Me.chkSecondaryDisplayPlaySound.Name = "chkSecondaryDisplayPlaySound"
         Me.chkSecondaryDisplayPlaySound.Size = New System.Drawing.Size(80, 17)

@@ -1,0 +1,63 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the desktop program's forms on the test's thread, as modMain does: the settings are saved to
+''' the settings file, loaded into modMain.Settings, and the forms pumped with DoEvents.
+''' </summary>
+Friend Module Ui
+
+    Public Sub LoadSettings(ssSettings As SettingsStore)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        ssSettings.SaveSettings()
+        modMain.Settings = SettingsStore.LoadSettings()
+    End Sub
+
+    Public Function ShowButton() As frmButton
+        Dim fButton As New frmButton()
+        fButton.Show()
+        Pump(300)
+        Return fButton
+    End Function
+
+    Public Sub Pump(intMilliseconds As Integer)
+        WaitFor(Function() False, intMilliseconds)
+    End Sub
+
+    ''' <summary>
+    ''' Pumps the forms until fCondition holds; False when it did not within intMilliseconds.
+    ''' </summary>
+    Public Function WaitFor(fCondition As Func(Of Boolean), Optional intMilliseconds As Integer = 10000) As Boolean
+        Dim swWait As Stopwatch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            If fCondition() Then Return True
+            Thread.Sleep(10)
+        Loop While swWait.ElapsedMilliseconds < intMilliseconds
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Real X input through xdotool, e.g. "mousemove 10 10 click 1", pumping the forms meanwhile.
+    ''' </summary>
+    Public Sub XDoTool(strArgs As String)
+        Using pTool As Process = Process.Start(New ProcessStartInfo("xdotool", strArgs) With {.UseShellExecute = False})
+            WaitFor(Function() pTool.HasExited)
+        End Using
+        Pump(200)
+    End Sub
+
+    ''' <summary>
+    ''' Runs aAction on the first open form of type T once it shows, from inside a modal loop.
+    ''' </summary>
+    Public Sub WhenShown(Of T As Form)(aAction As Action(Of T))
+        Dim timWatch As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timWatch.Tick,
+            Sub()
+                Dim fForm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                If fForm Is Nothing OrElse Not fForm.Visible Then Return
+                timWatch.Dispose()
+                aAction(fForm)
+            End Sub
+        timWatch.Start()
+    End Sub
+End Module
