@@ -48,7 +48,7 @@ Friend Class QueueServerProcess
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_pProcess.Kill()
+        If Not m_pProcess.HasExited Then m_pProcess.Kill()
         m_pProcess.WaitForExit()
     End Sub
 End Class

@@ -1,14 +1,5 @@
 Public Class StartTests
-    Implements IDisposable
-
-    Private ReadOnly m_sfFiles As New SettingsFiles()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each fForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            fForm.Dispose()
-        Next
-        m_sfFiles.Dispose()
-    End Sub
+    Inherits FormsTest
 
     <Fact>
     Public Sub TheButtonShowsAtTheSavedPlaceOnTheScreen()

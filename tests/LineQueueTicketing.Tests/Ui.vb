@@ -47,17 +47,42 @@ Friend Module Ui
     End Sub
 
     ''' <summary>
-    ''' Runs aAction on the first open form of type T once it shows, from inside a modal loop.
+    ''' Runs aAction on the first open form whose type is named strTypeName once it shows, from inside a
+    ''' modal loop.
     ''' </summary>
-    Public Sub WhenShown(Of T As Form)(aAction As Action(Of T))
+    Public Sub WhenShown(strTypeName As String, aAction As Action(Of Form))
         Dim timWatch As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler timWatch.Tick,
             Sub()
-                Dim fForm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                Dim fForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strTypeName)
                 If fForm Is Nothing OrElse Not fForm.Visible Then Return
                 timWatch.Dispose()
                 aAction(fForm)
             End Sub
         timWatch.Start()
     End Sub
+
+    ''' <summary>
+    ''' Runs a QueueApi call away from the forms' synchronization context and waits for it.
+    ''' </summary>
+    Public Function Run(Of T)(fCall As Func(Of Task(Of T))) As T
+        Return Task.Run(fCall).Result
+    End Function
 End Module
+
+''' <summary>
+''' A test of the desktop program's forms: the settings files are moved aside, and the forms closed after.
+''' </summary>
+Public MustInherit Class FormsTest
+    Implements IDisposable
+
+    Private ReadOnly m_sfFiles As New SettingsFiles()
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        For Each fForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            fForm.Dispose()
+        Next
+        Pump(100)
+        m_sfFiles.Dispose()
+    End Sub
+End Class
