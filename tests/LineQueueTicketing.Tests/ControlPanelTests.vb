@@ -1,15 +1,9 @@
 Imports LineQueueTicketing.API
 
 Public Class ControlPanelTests
-    Inherits FormsTest
+    Inherits QueueFormsTest
 
-    Private ReadOnly m_qspServer As New QueueServerProcess()
     Private ReadOnly m_qaApi As New QueueApi(m_qspServer.Url, "desk9", QueueServerProcess.KEY)
-
-    Public Overrides Sub Dispose()
-        MyBase.Dispose()
-        m_qspServer.Dispose()
-    End Sub
 
     Private Function ShowControlPanel() As frmControlPanel
         LoadSettings(New SettingsStore())
@@ -28,45 +22,49 @@ Public Class ControlPanelTests
 
     <Fact>
     Public Sub ListsRefreshesAndDeletesTheTickets()
-        Dim tFirst As Ticket = Run(Function() m_qaApi.EnqueueAsync())
-        Dim tSecond As Ticket = Run(Function() m_qaApi.EnqueueAsync())
-        Dim tAcquired As Ticket = Run(Function() m_qaApi.AcquireAsync())
+        OnFormsThread(Sub()
+            Dim tFirst As Ticket = Run(Function() m_qaApi.EnqueueAsync())
+            Dim tSecond As Ticket = Run(Function() m_qaApi.EnqueueAsync())
+            Dim tAcquired As Ticket = Run(Function() m_qaApi.AcquireAsync())
 
-        Dim fControlPanel As frmControlPanel = ShowControlPanel()
-        Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvNowServing.Items.Count = 1))
-        Assert.Equal({"2|" & LocalTime(tSecond.CreatedUTC)}, Rows(fControlPanel.lvInQueue))
-        Assert.Equal({"1|" & LocalTime(tFirst.CreatedUTC) & "|desk9|" & LocalTime(tAcquired.AcquiredUTC.Value)}, Rows(fControlPanel.lvNowServing))
+            Dim fControlPanel As frmControlPanel = ShowControlPanel()
+            Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvNowServing.Items.Count = 1))
+            Assert.Equal({"2|" & LocalTime(tSecond.CreatedUTC)}, Rows(fControlPanel.lvInQueue))
+            Assert.Equal({"1|" & LocalTime(tFirst.CreatedUTC) & "|desk9|" & LocalTime(tAcquired.AcquiredUTC.Value)}, Rows(fControlPanel.lvNowServing))
 
-        Run(Function() m_qaApi.EnqueueAsync())
-        fControlPanel.butRefresh.PerformClick()
-        Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvInQueue.Items.Count = 2))
+            Run(Function() m_qaApi.EnqueueAsync())
+            fControlPanel.butRefresh.PerformClick()
+            Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvInQueue.Items.Count = 2))
 
-        fControlPanel.lvInQueue.Items(1).Selected = True
-        fControlPanel.lvInQueue.Items(0).Selected = False
-        fControlPanel.butInQueueDelete.PerformClick()
-        Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvInQueue.Items.Count = 1))
-        Assert.Equal("2", fControlPanel.lvInQueue.Items(0).Text)
+            fControlPanel.lvInQueue.Items(1).Selected = True
+            fControlPanel.lvInQueue.Items(0).Selected = False
+            fControlPanel.butInQueueDelete.PerformClick()
+            Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvInQueue.Items.Count = 1))
+            Assert.Equal("2", fControlPanel.lvInQueue.Items(0).Text)
 
-        fControlPanel.butNowServingDelete.PerformClick()
-        Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvNowServing.Items.Count = 0))
-        Dim qsState As QueueState = Run(Function() m_qaApi.GetQueueAsync())
-        Assert.Equal({"2"}, qsState.InQueue.Select(Function(t) t.TicketNumber))
-        Assert.Empty(qsState.NowServing)
+            fControlPanel.butNowServingDelete.PerformClick()
+            Assert.True(WaitFor(Function() fControlPanel.Enabled AndAlso fControlPanel.lvNowServing.Items.Count = 0))
+            Dim qsState As QueueState = Run(Function() m_qaApi.GetQueueAsync())
+            Assert.Equal({"2"}, qsState.InQueue.Select(Function(t) t.TicketNumber))
+            Assert.Empty(qsState.NowServing)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub AnUnreachableServiceIsShownInAMessageBoxAndTheDialogStaysUsable()
-        Dim fControlPanel As frmControlPanel = ShowControlPanel()
-        Assert.True(WaitFor(Function() fControlPanel.Enabled))
-        m_qspServer.Dispose()
+        OnFormsThread(Sub()
+            Dim fControlPanel As frmControlPanel = ShowControlPanel()
+            Assert.True(WaitFor(Function() fControlPanel.Enabled))
+            m_qspServer.Dispose()
 
-        Dim strCaption As String = Nothing
-        WhenShown("MessageBoxForm", Sub(fMessage)
-                                        strCaption = fMessage.Text
-                                        fMessage.Close()
-                                    End Sub)
-        fControlPanel.butRefresh.PerformClick()
-        Assert.True(WaitFor(Function() strCaption IsNot Nothing AndAlso fControlPanel.Enabled))
-        Assert.Equal("Error", strCaption)
+            Dim strCaption As String = Nothing
+            WhenShown("MessageBoxForm", Sub(fMessage)
+                                            strCaption = fMessage.Text
+                                            fMessage.Close()
+                                        End Sub)
+            fControlPanel.butRefresh.PerformClick()
+            Assert.True(WaitFor(Function() strCaption IsNot Nothing AndAlso fControlPanel.Enabled))
+            Assert.Equal("Error", strCaption)
+        End Sub)
     End Sub
 End Class

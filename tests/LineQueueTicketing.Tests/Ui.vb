@@ -6,6 +6,40 @@ Imports System.Threading
 ''' </summary>
 Friend Module Ui
 
+    Private ReadOnly s_bcWork As New Concurrent.BlockingCollection(Of Action)()
+    Private s_tFormsThread As Thread
+
+    ''' <summary>
+    ''' Runs aAction on the one thread that every test's forms live on: Mono posts the callbacks of every
+    ''' WindowsFormsSynchronizationContext to the thread that made the first one.
+    ''' </summary>
+    Public Sub OnFormsThread(aAction As Action)
+        SyncLock s_bcWork
+            If s_tFormsThread Is Nothing Then
+                s_tFormsThread = New Thread(Sub()
+                                                For Each aWork As Action In s_bcWork.GetConsumingEnumerable()
+                                                    aWork()
+                                                Next
+                                            End Sub) With {.IsBackground = True}
+                s_tFormsThread.Start()
+            End If
+        End SyncLock
+
+        Dim exFailure As Exception = Nothing
+        Using mreDone As New ManualResetEventSlim()
+            s_bcWork.Add(Sub()
+                             Try
+                                 aAction()
+                             Catch ex As Exception
+                                 exFailure = ex
+                             End Try
+                             mreDone.Set()
+                         End Sub)
+            mreDone.Wait()
+        End Using
+        If exFailure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(exFailure).Throw()
+    End Sub
+
     Public Sub LoadSettings(ssSettings As SettingsStore)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         ssSettings.SaveSettings()
@@ -79,10 +113,26 @@ Public MustInherit Class FormsTest
     Private ReadOnly m_sfFiles As New SettingsFiles()
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
-        For Each fForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            fForm.Dispose()
-        Next
-        Pump(100)
+        OnFormsThread(Sub()
+            For Each fForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                fForm.Dispose()
+            Next
+            Pump(100)
+        End Sub)
         m_sfFiles.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' A test of the forms against the queue service stand-in, started for each test.
+''' </summary>
+Public MustInherit Class QueueFormsTest
+    Inherits FormsTest
+
+    Friend ReadOnly m_qspServer As New QueueServerProcess()
+
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
+        m_qspServer.Dispose()
     End Sub
 End Class
