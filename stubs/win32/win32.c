@@ -93,28 +93,37 @@ void *WindowFromPoint(POINT pt)
 }
 
 /* With GetRoot, the window of the form that holds hWnd, which is how Mono gives a Form's Handle: the
- * X window just below the form's top-level X window (the child of the root). */
+ * X window just below the form's top-level client window, the one that carries WM_STATE, or the child
+ * of the root when no window manager has framed it. */
 void *GetAncestor(void *hWnd, unsigned int gaFlags)
 {
     Display *pDisplay = GetDisplay();
-    Window wWindow = (Window)hWnd, wRoot, wParent, wGrandParent, *pChildren;
+    Window wWindow = (Window)hWnd, wBelow = (Window)hWnd, wRoot, wParent, *pChildren;
+    Atom aWmState, aType;
+    int intFormat;
+    unsigned long intItems, intAfter;
+    unsigned char *pData;
     unsigned int intChildren;
 
     if (pDisplay == NULL || hWnd == NULL)
         return NULL;
+    aWmState = XInternAtom(pDisplay, "WM_STATE", False);
     for (;;) {
+        pData = NULL;
+        if (XGetWindowProperty(pDisplay, wWindow, aWmState, 0, 0, False, AnyPropertyType, &aType, &intFormat,
+                               &intItems, &intAfter, &pData) != Success)
+            return NULL;
+        if (pData != NULL)
+            XFree(pData);
+        if (aType != None)
+            return (void *)wBelow;
         if (!XQueryTree(pDisplay, wWindow, &wRoot, &wParent, &pChildren, &intChildren))
             return NULL;
         if (pChildren != NULL)
             XFree(pChildren);
         if (wParent == wRoot || wParent == None)
-            return hWnd;
-        if (!XQueryTree(pDisplay, wParent, &wRoot, &wGrandParent, &pChildren, &intChildren))
-            return NULL;
-        if (pChildren != NULL)
-            XFree(pChildren);
-        if (wGrandParent == wRoot)
-            return (void *)wWindow;
+            return (void *)wBelow;
+        wBelow = wWindow;
         wWindow = wParent;
     }
 }

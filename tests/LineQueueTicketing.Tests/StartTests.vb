@@ -98,4 +98,20 @@ Public Class StartTests
             End Using
         End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TheButtonChecksEveryFiveSecondsThatItIsOnTopAndEverySecondWhileAWindowCoversIt()
+        OnFormsThread(Sub()
+            LoadSettings(New SettingsStore With {.ButtonX = 100, .ButtonY = 100})
+            Using fButton As frmButton = ShowButton()
+                Dim timOnTop As Windows.Forms.Timer = CType(GetType(frmButton).GetProperty("timOnTop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(fButton), Windows.Forms.Timer)
+                Assert.True(WaitFor(Function() timOnTop.Interval = 5000, 3000))
+
+                Using fCover As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = New Rectangle(90, 90, 100, 100)}
+                    fCover.Show()
+                    Assert.True(WaitFor(Function() timOnTop.Interval = 1000, 7000))
+                End Using
+            End Using
+        End Sub)
+    End Sub
 End Class
