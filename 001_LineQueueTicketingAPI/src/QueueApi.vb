@@ -75,6 +75,8 @@ Public Class QueueApi
       ' A 401 is detected from the text EnsureSuccessStatusCode puts in its exception message.
       If ex.Message.Contains("401") Then
         bUnauthorized = True
+      Else
+        Throw
       End If
     End Try
 

@@ -47,6 +47,8 @@ Public Class QueueApiTests
 
         Assert.Equal(QueueRecordStatus.InQueue, (Await m_qaApi.DeleteAsync("2")).Status)
         Assert.Equal(QueueRecordStatus.Acquired, (Await m_qaApi.DeleteAsync("1")).Status)
+        Dim ex As HttpRequestException = Await Assert.ThrowsAsync(Of HttpRequestException)(Function() m_qaApi.DeleteAsync("1"))
+        Assert.Contains("404", ex.Message)
         Dim qsState As QueueState = Await m_qaApi.GetQueueAsync()
         Assert.Empty(qsState.InQueue)
         Assert.Empty(qsState.NowServing)
