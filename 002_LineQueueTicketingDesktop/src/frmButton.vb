@@ -35,6 +35,12 @@ Public Class frmButton
 		Try
 			Await AcquireServeReleaseCustomer()
 		Catch ex As Exception
+			' A failed call leaves the button idle; a ticket that is still acquired is found again by
+			' CurrentAsync on the next press.
+			lblTicketNum.Text = "--"
+			Call HideCustomerPopup()
+			m_asState = AppState.Idle
+			Call UpdateVisualState()
 		Finally
 			Me.Enabled = True
 		End Try
@@ -44,6 +50,10 @@ Public Class frmButton
 		Try
 			Await AcquireServeReleaseCustomer()
 		Catch ex As Exception
+			lblTicketNum.Text = "--"
+			Call HideCustomerPopup()
+			m_asState = AppState.Idle
+			Call UpdateVisualState()
 		Finally
 			Me.Enabled = True
 		End Try

@@ -83,6 +83,25 @@ Public Class ButtonTests
     End Sub
 
     <Fact>
+    Public Sub AFailedCallLeavesTheButtonIdleForTheNextPress()
+        OnFormsThread(Sub()
+            Run(Function() m_qaKiosk.EnqueueAsync())
+            Dim fButton As frmButton = ShowButtonFor(New SettingsStore())
+            fButton.mnuPress.PerformClick()
+            Assert.True(WaitFor(Function() Popup() IsNot Nothing))
+            m_qspServer.Dispose()
+
+            ' The release fails, and so does the next press's call.
+            For intPress As Integer = 1 To 2
+                fButton.mnuPress.PerformClick()
+                Assert.True(WaitFor(Function() fButton.Enabled AndAlso fButton.lblTicketNum.Visible))
+                Assert.Equal({"--", "Red"}, {fButton.lblTicketNum.Text, fButton.BackColor.Name})
+                Assert.Null(Popup())
+            Next
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ARightClickOrALongPressOpensTheMenuAndExitClosesTheProgram()
         OnFormsThread(Sub()
             Run(Function() m_qaKiosk.EnqueueAsync())
