@@ -191,7 +191,8 @@ Public Class SettingsStore
 
             ' if failed to loadconfig, try and load the backup config file
             If aBmp Is Nothing Then
-                ' This branch runs when the main file is absent, so the backup copy is tried next.
+                ' This branch runs when the main file is absent or unreadable, so the backup copy is
+                ' tried next and, once loaded, copied back over the main file.
                 aBmp = LoadSettings(SettingsBackupFile)
                 If aBmp Is Nothing Then
                     ' return a default
@@ -202,7 +203,7 @@ Public Class SettingsStore
                 Else
                     Try
                         ' A failed copy is ignored so the loaded backup is still returned.
-                        File.Copy(SettingsFile, SettingsBackupFile, True)
+                        File.Copy(SettingsBackupFile, SettingsFile, True)
                     Catch
                     End Try
                 End If
@@ -214,8 +215,8 @@ Public Class SettingsStore
         Catch
             ' Return default value
             LoadSettings = New SettingsStore
-            ' Any exception during loading ends here, including a file that fails to deserialize,
-            ' and the defaults then overwrite both files.
+            ' Any other exception during loading ends here, and the defaults then overwrite both
+            ' files.
             LoadSettings.SaveSettings()
         End Try
 
@@ -236,11 +237,13 @@ Public Class SettingsStore
         End If
 
         If fInfo.Exists Then
-            ' An absent file yields Nothing. A file that exists but cannot be deserialized throws
-            ' to the caller instead.
+            ' An absent file, or one that cannot be deserialized, yields Nothing.
             Using Fs As New FileStream(fInfo.FullName, FileMode.Open)
                 Dim oXml As New XmlSerializer(GetType(SettingsStore))
-                aBmp = DirectCast(oXml.Deserialize(Fs), SettingsStore)
+                Try
+                    aBmp = DirectCast(oXml.Deserialize(Fs), SettingsStore)
+                Catch ex As InvalidOperationException
+                End Try
                 Fs.Close()
             End Using
         End If

@@ -32,12 +32,13 @@ Public Class SettingsStoreTests
     End Sub
 
     <Fact>
-    Public Sub UnreadableMainFileGivesTheDefaultsAndOverwritesIt()
-        Call New SettingsStore With {.ApiKey = "lostkey"}.SaveSettings()
+    Public Sub UnreadableMainFileGivesTheBackupsValuesAndIsRestoredFromIt()
+        Call New SettingsStore With {.ApiKey = "backupkey"}.SaveSettings()
         File.WriteAllText(SettingsStore.SettingsFile, "<Settings><SecondaryDisplayForeColor>not hex</SecondaryDisplayForeColor></Settings>")
 
-        Assert.Equal("temporarykey", SettingsStore.LoadSettings().ApiKey)
-        Assert.Contains("temporarykey", File.ReadAllText(SettingsStore.SettingsBackupFile))
+        Assert.Equal("backupkey", SettingsStore.LoadSettings().ApiKey)
+        Assert.Contains("backupkey", File.ReadAllText(SettingsStore.SettingsFile))
+        Assert.Contains("backupkey", File.ReadAllText(SettingsStore.SettingsBackupFile))
     End Sub
 
     <Fact>
