@@ -285,9 +285,8 @@ Public Class AutoSizeLabel
     <SuppressMessage("Microsoft.Usage", "CA2214:DoNotCallOverridableMethodsInConstructors", Justification:="This is the typical VB Pattern")> _
     <SuppressMessage("Microsoft.Globalization", "CA1303:Donotpassliteralsasparameters", MessageId:="System.Drawing.Graphics.DrawString(System.String,System.Drawing.Font,System.Drawing.Brush,System.Drawing.RectangleF,System.Drawing.StringFormat)", Justification:="This control only is intended to be monolingual")> _
     Private Sub Redraw(gGraphics As Graphics)
-        ' FontSizeMin must hold a value here, because Value on an empty Nullable throws
-        ' InvalidOperationException.
-        Dim intFontSize As Integer = m_intFontSizeMin.Value
+        ' With no FontSizeMin the sizes are tried from the smallest up.
+        Dim intFontSize As Integer = m_intFontSizeMin.GetValueOrDefault()
 
         ' AntiAlias applies to both MeasureString and DrawString on this Graphics, so the
         ' measurement matches what is drawn.
@@ -318,7 +317,7 @@ Public Class AutoSizeLabel
                     End Using
 
                     'Exit this loop if the text is at least as big as the display area or greater, but keep that font size
-                    If (sizeOut.Width >= (Me.ClientSize.Width - MARGIN_H)) OrElse (sizeOut.Height >= (Me.ClientSize.Height - MARGIN_V)) OrElse (intFontSize > m_intFontSizeMax) Then
+                    If (sizeOut.Width >= (Me.ClientSize.Width - MARGIN_H)) OrElse (sizeOut.Height >= (Me.ClientSize.Height - MARGIN_V)) OrElse (intFontSize >= m_intFontSizeMax) Then
                         Exit Do
                     End If
                 Loop
@@ -347,6 +346,14 @@ Public Class AutoSizeLabel
             ' measured.
             gGraphics.Clear(Me.BackColor)
         End If
+    End Sub
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If (m_bBackBuffer IsNot Nothing) Then
+            m_bBackBuffer.Dispose()
+            m_bBackBuffer = Nothing
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     Private Shared Function GetHorizontalAlignment(caTextAlign As Drawing.ContentAlignment) As StringAlignment

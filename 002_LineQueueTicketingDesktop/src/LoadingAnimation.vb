@@ -9,7 +9,7 @@ Public Class LoadingAnimation
     Private m_intPropNumBars As Integer = 12
     Private m_intPropInterval As Integer = 100
     Private m_blnPropHighQuality As Boolean = True
-    Private ReadOnly m_tTimer As Threading.Timer
+    Private ReadOnly m_tTimer As Windows.Forms.Timer
 
     <DefaultValue(12)>
     Public Property NumBars As Integer
@@ -30,7 +30,7 @@ Public Class LoadingAnimation
         End Get
         Set(ByVal value As Integer)
             m_intPropInterval = value
-            m_tTimer.Change(value, value)
+            m_tTimer.Interval = value
         End Set
     End Property
 
@@ -48,13 +48,14 @@ Public Class LoadingAnimation
 
     Public Sub New()
         SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
-        m_tTimer = New Threading.Timer(AddressOf TimerExpire, Nothing, m_intPropInterval, m_intPropInterval)
+        m_tTimer = New Windows.Forms.Timer With {.Interval = m_intPropInterval, .Enabled = True}
+        AddHandler m_tTimer.Tick, AddressOf TimerExpire
     End Sub
 
     ''' <summary>
-    ''' Runs on a thread-pool thread on every Interval tick, not on the UI thread.
+    ''' Runs on the UI thread on every Interval tick, so the step and the repaint stay on that thread.
     ''' </summary>
-    Private Sub TimerExpire(ByVal state As Object)
+    Private Sub TimerExpire(ByVal sender As Object, ByVal e As EventArgs)
         ' NumBars must not be zero, or Mod throws DivideByZeroException.
         m_intAnimationStep = (m_intAnimationStep + 1) Mod m_intPropNumBars
         Invalidate()
@@ -155,13 +156,16 @@ Public Class LoadingAnimation
                         x.Rotate((CSng(loopIndex) / CSng(m_intPropNumBars)) * 360.0F + ((CSng(m_intAnimationStep) / CSng(m_intPropNumBars)) * 360.0F))
                         g.Transform = x
                         g.FillPath(b, dfDet)
+                        x.Dispose()
                     End Using
                 Next
             End Using
         End If
+        dfDet.Dispose()
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        m_tTimer.Dispose()
         If m_bBackBuffer IsNot Nothing Then
             m_bBackBuffer.Dispose()
             m_bBackBuffer = Nothing
