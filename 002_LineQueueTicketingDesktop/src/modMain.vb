@@ -12,7 +12,7 @@ Module modMain
 #Region " Main Function "
 
     ' Main Entry point in the application
-    <MTAThread()>
+    <STAThread()>
     Public Sub Main()
 
         ' This must run before any window is created. The settings are then loaded before the
