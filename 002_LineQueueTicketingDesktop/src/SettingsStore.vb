@@ -187,19 +187,19 @@ Public Class SettingsStore
         Try
 
             ' load options 
-            Dim aBmp As SettingsStore = LoadSettings(SettingsFile)
+            Dim ssSettings As SettingsStore = LoadSettings(SettingsFile)
 
             ' if failed to loadconfig, try and load the backup config file
-            If aBmp Is Nothing Then
+            If ssSettings Is Nothing Then
                 ' This branch runs when the main file is absent or unreadable, so the backup copy is
                 ' tried next and, once loaded, copied back over the main file.
-                aBmp = LoadSettings(SettingsBackupFile)
-                If aBmp Is Nothing Then
+                ssSettings = LoadSettings(SettingsBackupFile)
+                If ssSettings Is Nothing Then
                     ' return a default
-                    aBmp = New SettingsStore
+                    ssSettings = New SettingsStore
                     ' When neither file exists, the defaults are written so that both files exist
                     ' on the next start.
-                    aBmp.SaveSettings()
+                    ssSettings.SaveSettings()
                 Else
                     Try
                         ' A failed copy is ignored so the loaded backup is still returned.
@@ -210,7 +210,7 @@ Public Class SettingsStore
             End If
 
             ' Return value
-            Return aBmp
+            Return ssSettings
 
         Catch
             ' Return default value
@@ -229,7 +229,7 @@ Public Class SettingsStore
     ''' <returns>The current settings (or defaults is no last save file)</returns>
     Private Shared Function LoadSettings(strPath As String) As SettingsStore
 
-        Dim aBmp As SettingsStore = Nothing
+        Dim ssSettings As SettingsStore = Nothing
         Dim fInfo As New FileInfo(strPath)
         ' ensure file exists
         If Not fInfo.Directory.Exists Then
@@ -241,7 +241,7 @@ Public Class SettingsStore
             Using Fs As New FileStream(fInfo.FullName, FileMode.Open)
                 Dim oXml As New XmlSerializer(GetType(SettingsStore))
                 Try
-                    aBmp = DirectCast(oXml.Deserialize(Fs), SettingsStore)
+                    ssSettings = DirectCast(oXml.Deserialize(Fs), SettingsStore)
                 Catch ex As InvalidOperationException
                 End Try
                 Fs.Close()
@@ -249,7 +249,7 @@ Public Class SettingsStore
         End If
 
         ' Return value
-        Return aBmp
+        Return ssSettings
 
     End Function
 
