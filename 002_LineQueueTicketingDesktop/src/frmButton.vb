@@ -154,7 +154,7 @@ Public Class frmButton
 			' While calling, poll at 100 ms. Any input since ResetActivityMonitor counts as the
 			' clerk taking the customer.
 			Me.timActivityMonitor.Interval = 100
-			If HasUserInputOcurred() Then
+			If HasUserInputOccurred() Then
 				Me.timActivityMonitor.Enabled = False
 				Me.timActivityMonitor.Interval = 1000
 
@@ -200,15 +200,15 @@ Public Class frmButton
 	End Sub
 	Private Sub HideCustomerPopup()
 		If m_fCustomerPopup IsNot Nothing Then
-			m_fCustomerPopup?.Hide()
-			m_fCustomerPopup?.Dispose()
+			m_fCustomerPopup.Hide()
+			m_fCustomerPopup.Dispose()
 			m_fCustomerPopup = Nothing
 		End If
 	End Sub
 	Private Sub ResetActivityMonitor()
 		m_intLastActivityTickTime = GetTicksTimeOfLastInput()
 	End Sub
-	Private Function HasUserInputOcurred() As Boolean
+	Private Function HasUserInputOccurred() As Boolean
 		Dim intTickOfLastInput As UInteger = GetTicksTimeOfLastInput()
 		' Only inequality is tested, so tick wraparound of the last-input time cannot break
 		' detection. If GetLastInputInfo fails, both reads return 0 and no input is ever detected.
@@ -302,12 +302,11 @@ Public Class frmButton
 			End If
 		ElseIf (e.Button And MouseButtons.Right) <> 0 Then
 			If m_blnDragging = False Then
-				Dim newArgs As MouseEventArgs = New MouseEventArgs(MouseButtons.Right, 1, m_intDownPosX, m_intDownPosY, 0)
-				Me.OnMouseClick(newArgs)
+				Me.OnMouseClick(New MouseEventArgs(MouseButtons.Right, 1, m_intDownPosX, m_intDownPosY, 0))
 			End If
 		End If
 	End Sub
-	Private Sub timLogPressTimer_Tick(sender As Object, e As EventArgs) Handles timLongPressTimer.Tick
+	Private Sub timLongPressTimer_Tick(sender As Object, e As EventArgs) Handles timLongPressTimer.Tick
 		timLongPressTimer.Enabled = False
 
 		' MouseDown is cleared so that the following MouseUp does not also trigger a press.
@@ -316,7 +315,6 @@ Public Class frmButton
 		m_blnPressed = False
 		Call UpdateVisualState()
 
-		Dim newArgs As MouseEventArgs = New MouseEventArgs(MouseButtons.Right, 1, m_intDownPosX, m_intDownPosY, 0)
-		Me.OnMouseClick(newArgs)
+		Me.OnMouseClick(New MouseEventArgs(MouseButtons.Right, 1, m_intDownPosX, m_intDownPosY, 0))
 	End Sub
 End Class
