@@ -5,13 +5,13 @@ Public Class ScreenHelper
     ''' fully covered. For example, a 200x100 rectangle split evenly over two screens gives 20000 -
     ''' 10000 - 10000 = 0. A zero-size rectangle always counts as on screen.
     ''' </summary>
-    Public Shared Function IsRectFullyOnScreen(rRect As Rectangle)
-        Dim intArea As Integer = CType((rRect.Width * rRect.Height), Integer)
+    Public Shared Function IsRectFullyOnScreen(rRect As Rectangle) As Boolean
+        Dim intArea As Integer = rRect.Width * rRect.Height
         Dim rIntersectRect As Rectangle
 
         For Each rScreenRect As Rectangle In GetScreenRects()
             rIntersectRect = Rectangle.Intersect(rRect, rScreenRect)
-            intArea -= CType((rIntersectRect.Width * rIntersectRect.Height), Integer)
+            intArea -= rIntersectRect.Width * rIntersectRect.Height
         Next
         Return (intArea <= 0)
     End Function
@@ -80,8 +80,7 @@ Public Class ScreenHelper
     End Function
 
     Private Shared Function GetScreenRects() As List(Of Rectangle)
-        Dim scrAll() As Screen = Screen.AllScreens
-        Return scrAll.Select(Function(s) s.Bounds).ToList()
+        Return Screen.AllScreens.Select(Function(s) s.Bounds).ToList()
     End Function
 
     Private Shared Function GetSquaredDistanceToRect(pPoint As Point, rRect As Rectangle) As Integer
