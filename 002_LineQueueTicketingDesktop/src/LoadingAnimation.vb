@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Threading
 
 Public Class LoadingAnimation
     Inherits Control
@@ -125,16 +124,16 @@ Public Class LoadingAnimation
 
         If blnRedraw = False Then Return
 
-        Dim dfDet As New Drawing2D.GraphicsPath
-        dfDet.StartFigure()
+        Dim gpBar As New Drawing2D.GraphicsPath
+        gpBar.StartFigure()
         ' One rounded bar, 0.1 wide, in a space where the ring spans -1 to 1 around the origin.
-        dfDet.AddArc(CSng(0 - 0.05), CSng(0.75), CSng(0.1), CSng(0.1), CSng(0), CSng(180))
-        dfDet.AddLine(CSng(0 - 0.05), CSng(0.3), CSng(0 - 0.05), CSng(0.7))
-        dfDet.AddArc(CSng(0 - 0.05), CSng(0.3), CSng(0.1), CSng(0.1), CSng(180), CSng(180))
-        dfDet.AddLine(CSng(0.05), CSng(0.7), CSng(0.05), CSng(0.3))
-        dfDet.CloseFigure()
+        gpBar.AddArc(-0.05F, 0.75F, 0.1F, 0.1F, 0F, 180F)
+        gpBar.AddLine(-0.05F, 0.3F, -0.05F, 0.7F)
+        gpBar.AddArc(-0.05F, 0.3F, 0.1F, 0.1F, 180F, 180F)
+        gpBar.AddLine(0.05F, 0.7F, 0.05F, 0.3F)
+        gpBar.CloseFigure()
 
-        Dim x As Drawing2D.Matrix
+        Dim mtxBar As Drawing2D.Matrix
 
         If m_bBackBuffer IsNot Nothing Then
             Using g As Graphics = Graphics.FromImage(m_bBackBuffer)
@@ -151,17 +150,17 @@ Public Class LoadingAnimation
                     Using b As New SolidBrush(Color.FromArgb(CInt(Int((CSng(loopIndex) / CSng(m_intPropNumBars)) * 255.0F)), ForeColor))
                         ' Maps (-1,-1) to the top-left and (1,1) to the bottom-right, so a
                         ' non-square control stretches the ring.
-                        x = New Drawing2D.Matrix(New RectangleF(-1, -1, 2, 2), {New PointF(0, 0), New PointF(m_bBackBuffer.Width, 0), New PointF(0, m_bBackBuffer.Height)})
+                        mtxBar = New Drawing2D.Matrix(New RectangleF(-1, -1, 2, 2), {New PointF(0, 0), New PointF(m_bBackBuffer.Width, 0), New PointF(0, m_bBackBuffer.Height)})
                         ' With 12 bars at step 3, bar 2 turns 60 + 90 = 150 degrees.
-                        x.Rotate((CSng(loopIndex) / CSng(m_intPropNumBars)) * 360.0F + ((CSng(m_intAnimationStep) / CSng(m_intPropNumBars)) * 360.0F))
-                        g.Transform = x
-                        g.FillPath(b, dfDet)
-                        x.Dispose()
+                        mtxBar.Rotate((CSng(loopIndex) / CSng(m_intPropNumBars)) * 360.0F + ((CSng(m_intAnimationStep) / CSng(m_intPropNumBars)) * 360.0F))
+                        g.Transform = mtxBar
+                        g.FillPath(b, gpBar)
+                        mtxBar.Dispose()
                     End Using
                 Next
             End Using
         End If
-        dfDet.Dispose()
+        gpBar.Dispose()
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
